@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="NSChartRequistion.aspx.vb" Inherits="NS_NSChartRequistion" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="NSChartRequistion.aspx.vb" Inherits="NS_NSChartRequistion" %>
 
 <!DOCTYPE html>
  
