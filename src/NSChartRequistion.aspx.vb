@@ -53,7 +53,9 @@ Partial Class NS_NSChartRequistion
                     txtoutlet.Value = dtoutlet.Rows(0).Item("OUC_DESC").ToString
                 End If
             End If
-            txtrequest.Value = Session("UserName").ToString
+            If Not IsPostBack Then
+                txtrequest.Value = Session("UserName").ToString
+            End If
             hdnChanged.Value = "0"
             _genFun.RunScript(Me, "SetDateTimePicker();", False)
             If Request("Module") = "WE" Then
