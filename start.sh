@@ -28,7 +28,7 @@ if [ -z "$(psql_admin -c "SELECT 1 FROM pg_database WHERE datname = 'chartreq'")
 fi
 
 # FastCGI server and nginx (started anew on each run)
-for pid in "$RUN"/*.pid; do [ -f "$pid" ] && kill "$(cat "$pid")" 2>/dev/null; rm -f "$pid"; done
+for pid in "$RUN"/*.pid; do [ -f "$pid" ] && { kill "$(cat "$pid")" 2>/dev/null || true; rm -f "$pid"; }; done
 sleep 1
 PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all nohup fastcgi-mono-server4 /applications=/:"$ROOT/src/_" \
     /socket=tcp:127.0.0.1:9000 >"$RUN/fastcgi.log" 2>&1 &

@@ -43,8 +43,8 @@ CREATE TABLE chart_requisition (
     rrc_reqby          varchar(40),
     us_code            varchar(20),
     mh_code            varchar(10),
-    rrc_cancel         char(1) NOT NULL DEFAULT '',   -- 'C': cancelled
-    rrc_chartoutstatus char(1) NOT NULL DEFAULT 'N'   -- Y: chart out to the requesting outlet, N: pending
+    rrc_cancel         varchar(1) NOT NULL DEFAULT '',   -- 'C': cancelled
+    rrc_chartoutstatus varchar(1) NOT NULL DEFAULT 'N'   -- Y: chart out to the requesting outlet, N: pending
 );
 
 INSERT INTO outlet VALUES ('W1', 'GENERAL WARD', 'N'), ('ICU', 'INTENSIVE CARE UNIT', 'N'), ('EMR', 'EMR OUTPATIENTS', 'Y');
