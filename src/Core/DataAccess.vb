@@ -6,7 +6,7 @@ Namespace Cylaza.Mediware.CAS.Core
     Public Class DataAccess
         Public Shared Function GetDataTable(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
             Dim dt As New DataTable
-            Using conn As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("CAS").ConnectionString)
+            Using conn As NpgsqlConnection = Connection()
                 Dim adapter As New NpgsqlDataAdapter(Command(sql, conn, values))
                 adapter.Fill(dt)
             End Using
@@ -14,10 +14,14 @@ Namespace Cylaza.Mediware.CAS.Core
         End Function
 
         Public Shared Function ExecuteNonQuery(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
-            Using conn As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("CAS").ConnectionString)
+            Using conn As NpgsqlConnection = Connection()
                 conn.Open()
                 Return Command(sql, conn, values).ExecuteNonQuery()
             End Using
+        End Function
+
+        Private Shared Function Connection() As NpgsqlConnection
+            Return New NpgsqlConnection(ConfigurationManager.ConnectionStrings("CAS").ConnectionString)
         End Function
 
         Private Shared Function Command(ByVal sql As String, ByVal conn As NpgsqlConnection, ByVal values() As Object) As NpgsqlCommand
