@@ -36,7 +36,8 @@ Partial Class NS_NSChartRequistion
             Else
                 txtPatientID.Enabled = True
             End If
-            If Request("Module") = "WE" Then
+            If hdnedit.Value = "E" And Request("__EVENTTARGET") = btnadvsav.UniqueID Then ' an update keeps the outlet of the requisition that LoadChart opened
+            ElseIf Request("Module") = "WE" Then
                 dthooutlet = NSChartRequistionBLL.LoadOutletForEMR()
                 If dthooutlet.Rows.Count > 0 Then
                     If Not IsDBNull(dthooutlet.Rows(0).Item("OU_CODE")) Then
@@ -445,6 +446,7 @@ Partial Class NS_NSChartRequistion
             End If
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            RunScript("ShowError('Error','Data cannot be saved')")
         End Try
     End Sub
     Protected Sub BtnNew_ServerClick(sender As Object, e As EventArgs) Handles BtnNew.ServerClick

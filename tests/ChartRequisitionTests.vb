@@ -126,13 +126,13 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J5_UpdateChangesDescriptionAndRequestBy()
+    Public Sub J5_UpdateChangesDescriptionAndRequestByAndKeepsOutlet()
         Dim slno = NewRequisition(NewPatient(), "ICU", "N")
         site.SignIn()
         OpenFromChartSearch(slno)
         site.PostBack("__EVENTTARGET=btnadvsav", "txtDescription=Needed for surgery", "txtrequest=Dr Menon")
         Assert.Contains("Info: Data updated successfully", site.Messages())
-        Assert.Equal("Needed for surgery|Dr Menon|", Query("SELECT concat_ws('|', rrc_desc, rrc_reqby, rrc_cancel) FROM chart_requisition WHERE rrn_slno = $1", slno))
+        Assert.Equal("Needed for surgery|Dr Menon||ICU", Query("SELECT concat_ws('|', rrc_desc, rrc_reqby, rrc_cancel, ou_code) FROM chart_requisition WHERE rrn_slno = $1", slno))
     End Sub
 
     <Fact>
