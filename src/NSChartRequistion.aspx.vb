@@ -105,7 +105,7 @@ Partial Class NS_NSChartRequistion
             hdnoucode.Value = dtchartissue.Rows(0).Item("OU_CODE").ToString
             Me.txtrequest.Value = dtchartissue.Rows(0).Item("RRC_REQBY").ToString
             Me.txtDescription.Value = dtchartissue.Rows(0).Item("RRC_DESC").ToString
-            Me.txtDate.Value = _gen.GetDateString(CDate(dtchartissue.Rows(0).Item("RRD_DATE")), "dd/MM/yyyy")
+            Me.txtDate.Value = _gen.GetDateString(dtchartissue.Rows(0).Item("RRD_DATE"), "dd/MM/yyyy")
             hdnrrcancel.Value = dtchartissue.Rows(0).Item("RRC_CANCEL").ToString
             If hdnrrcancel.Value = "C" Then
                 rrcanc.InnerText = "Cancelled"
@@ -252,9 +252,7 @@ Partial Class NS_NSChartRequistion
     End Sub
     Private Function GetGender(ByVal GenderCode As String) As String
 
-        Dim genderName As String = GenderCode
-
-        Select Case genderName
+        Select Case GenderCode
             Case "M"
                 Return "Male"
             Case "F"
@@ -289,7 +287,7 @@ Partial Class NS_NSChartRequistion
             dtPat = PatientBLL.GetPatientById(strPatId, "", "", "", "")
             If dtPat.Rows.Count > 0 Then
                 If Not IsDBNull(dtPat.Rows(0).Item("PT_NO")) Then
-                    PatientDetailsSearch(CStr(dtPat.Rows(0).Item("PT_NO")))
+                    PatientDetailsSearch(dtPat.Rows(0).Item("PT_NO"))
                 End If
             Else
                 RunScript("ShowError('Warning','Invalid Patient ID ');")
@@ -349,9 +347,9 @@ Partial Class NS_NSChartRequistion
     End Sub
     Private Sub RunScript(ByVal Script As String, Optional ByVal addScriptTag As Boolean = False)
         If addScriptTag = True Then
-            Script = "$(document).ready(function() { " & "  " & Script & "});"
+            Script = "$(document).ready(function() {   " & Script & "});"
         End If
-        ScriptManager.RegisterClientScriptBlock(Me, Me.[GetType](), DateTime.Now.ToString("yyyyMMddHHmmss") & CStr(Rnd(1500)), Script, True)
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), Script, True)
     End Sub
     Protected Sub btnadvsav_ServerClick(sender As Object, e As EventArgs) Handles btnadvsav.ServerClick
         Try

@@ -18,9 +18,9 @@ Namespace Cylaza.Mediware.CAS.Core
 
         Public Sub RunScript(ByVal page As Page, ByVal Script As String, Optional ByVal addScriptTag As Boolean = False)
             If addScriptTag = True Then
-                Script = "$(document).ready(function() { " & "  " & Script & "});"
+                Script = "$(document).ready(function() {   " & Script & "});"
             End If
-            ScriptManager.RegisterClientScriptBlock(page, page.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & CStr(Rnd(1500)), Script, True)
+            ScriptManager.RegisterClientScriptBlock(page, page.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), Script, True)
         End Sub
 
         ''' <summary>Appends the message and the exception to the log file that Web.config's "LogFile" setting names.</summary>
