@@ -50,7 +50,7 @@
 
             }
         });
-                var date = "<% DateTime.Now.ToString("dd/MM/yyyy, System.Globalization.CultureInfo.InvariantCulture") %>";
+                var date = "<% DateTime.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) %>";
                 var Modulename = '<%=HttpUtility.JavaScriptStringEncode(Request("Module"))%>';
                 var ptno = '<%=HttpUtility.JavaScriptStringEncode(Request("Pt_No"))%>';
                 var ipno = '<%=HttpUtility.JavaScriptStringEncode(Request("IpNo"))%>';
