@@ -9,7 +9,7 @@ Public Class ChartRequisitionTests
     Private ReadOnly site As New Site
 
     <Fact>
-    Public Sub J1_SignInOpensPageWithOutletAndUser()
+    Public Sub SignInOpensPageWithOutletAndUser()
         site.SignIn()
         Assert.Equal("GENERAL WARD", site.Value("txtoutlet"))
         Assert.Equal("W1", site.Value("hdnoucode"))
@@ -28,7 +28,7 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J2_ShowDisplaysPatientAndChartOutList()
+    Public Sub ShowDisplaysPatientAndChartOutList()
         Dim ptno = NewPatient()
         NewRequisition(ptno, "ICU", "Y")
         site.SignIn()
@@ -70,7 +70,7 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J3_SaveStoresRequisition()
+    Public Sub SaveStoresRequisition()
         Dim ptno = NewPatient()
         site.SignIn()
         site.PostBack("__EVENTTARGET=BtnShow", "txtPatientID=" & ptno)
@@ -103,7 +103,7 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J4_ChartSearchOpensRequisition()
+    Public Sub ChartSearchOpensRequisition()
         Dim ptno = NewPatient()
         Dim slno = NewRequisition(ptno, "ICU", "N")
         site.SignIn()
@@ -126,7 +126,7 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J5_UpdateChangesDescriptionAndRequestByAndKeepsOutlet()
+    Public Sub UpdateChangesDescriptionAndRequestByAndKeepsOutlet()
         Dim slno = NewRequisition(NewPatient(), "ICU", "N")
         site.SignIn()
         OpenFromChartSearch(slno)
@@ -136,7 +136,7 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J6_DeleteCancelsRequisition()
+    Public Sub DeleteCancelsRequisition()
         Dim slno = NewRequisition(NewPatient(), "ICU", "N")
         site.SignIn()
         OpenFromChartSearch(slno)
@@ -165,7 +165,7 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J7_NewClearsForm()
+    Public Sub NewClearsForm()
         Dim slno = NewRequisition(NewPatient(), "ICU", "N", "C")
         site.SignIn()
         OpenFromChartSearch(slno)
@@ -179,7 +179,7 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J8_EmrModuleUsesEmrOutlet()
+    Public Sub EmrModuleUsesEmrOutlet()
         site.SignIn()
         site.Open(Page & "?Module=WE")
         Assert.Equal("EMR OUTPATIENTS", site.Value("txtoutlet"))
@@ -188,7 +188,7 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J9_OpenForOnePatient()
+    Public Sub OpenForOnePatient()
         Dim ptno = NewPatient()
         site.SignIn()
         site.Open(Page & "?Pt_No=" & ptno)
@@ -200,7 +200,7 @@ Public Class ChartRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub J10_PageLoadFailureIsLogged()
+    Public Sub PageLoadFailureIsLogged()
         Dim dir = New DirectoryInfo(AppContext.BaseDirectory)
         Do Until File.Exists(Path.Combine(dir.FullName, "start.sh"))
             dir = dir.Parent
